@@ -1,7 +1,7 @@
 ' Saves and restores a form's bounds and window state in a per-user registry key named from the
 ' application string and the form's Name. Bounds are written and applied only while the state is
-' normal, so a maximised window keeps its last normal bounds. Missing values fall back to the
-' form's current ones.
+' normal, so a maximised window keeps its last normal bounds. A minimised form is stored as normal,
+' so it reopens at its last normal bounds. Missing values fall back to the form's current ones.
 Imports System.Windows.Forms
 Imports Microsoft.Win32
 
@@ -44,7 +44,7 @@ Public Class Form
 
         ' The state is stored as an integer, for example 2 for maximised, which LoadSettings reads
         ' back into WindowState.
-        objRegKey.SetValue("WindowState", CType(frm.WindowState, Integer))
+        objRegKey.SetValue("WindowState", CType(If(frm.WindowState = FormWindowState.Minimized, FormWindowState.Normal, frm.WindowState), Integer))
         objRegKey.Close()
     End Sub
 End Class

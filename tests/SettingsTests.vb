@@ -19,7 +19,11 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub FormKeepsItsBoundsAndState()
-        Settings.Form.SaveSettings(App, New Form With {.Name = "frmMain", .Left = 110, .Top = 120, .Width = 330, .Height = 240})
+        Dim saved As New Form With {.Name = "frmMain", .Left = 110, .Top = 120, .Width = 330, .Height = 240}
+        Settings.Form.SaveSettings(App, saved)
+        ' Closed while minimised, it reopens normal at its last normal bounds.
+        saved.WindowState = FormWindowState.Minimized
+        Settings.Form.SaveSettings(App, saved)
         Dim frm As New Form With {.Name = "frmMain", .WindowState = FormWindowState.Minimized}
         Settings.Form.LoadSettings(App, frm)
         Assert.Equal(FormWindowState.Normal, frm.WindowState)
