@@ -16,7 +16,7 @@ Public Class Listview
         If IsNothing(objRegKey) = False Then
             For intColumn = 0 To lvw.Columns.Count - 1
                 ' For example, the third column reads "Width 2" and defaults to its current width.
-                lvw.Columns(intColumn).Width = objRegKey.GetValue("Width " & CStr(intColumn), lvw.Columns(intColumn).Width)
+                lvw.Columns(intColumn).Width = objRegKey.GetValue("Width " & intColumn, lvw.Columns(intColumn).Width)
             Next
             objRegKey.Close()
         End If
@@ -34,7 +34,7 @@ Public Class Listview
         End If
 
         For intColumn = 0 To lvw.Columns.Count - 1
-            objRegKey.SetValue("Width " & CStr(intColumn), lvw.Columns(intColumn).Width)
+            objRegKey.SetValue("Width " & intColumn, lvw.Columns(intColumn).Width)
         Next
 
         objRegKey.Close()
